@@ -7,15 +7,15 @@ Public Class ClsINI
 
     Public Declare Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" ( _
                                      ByVal lpApplicationName As _
-                                     String, ByVal lpKeyName As String, _
-                                     ByVal lpString As String, _
+                                     String, <MarshalAs(UnmanagedType.LPStr)> ByVal lpKeyName As String, _
+                                     <MarshalAs(UnmanagedType.LPStr)> ByVal lpString As String, _
                                      ByVal lpFileName As String _
                                       ) As Integer
     ' Reads a string from the initialization file.
     Public Declare Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringA" ( _
                                          ByVal lpApplicationName As _
                                          String, ByVal lpKeyName As String, _
-                                         ByVal lpDefault As String, _
+                                         <MarshalAs(UnmanagedType.LPStr)> ByVal lpDefault As String, _
                                          ByVal lpReturnedString As String, _
                                          ByVal nSize As Integer, _
                                          ByVal lpFileName As String _

@@ -2,5 +2,9 @@ Namespace My
 
     Partial Friend Class MyApplication
 
+        <Global.System.Diagnostics.DebuggerStepThroughAttribute()> _
+        Protected Overrides Sub OnCreateMainForm()
+            Me.MainForm = Global.DBConfig.frmDBConfig
+        End Sub
     End Class
 End Namespace
