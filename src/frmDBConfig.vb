@@ -50,6 +50,16 @@ Public Class frmDBConfig
 
     End Sub
 
+    Private Sub BtnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnOk.Click
+        Dim Config As New ClsDBConfig(_INIFileName, ClsDBConfig.MyDataProvider.SqlClient, _sKey)
+        If Config.WriteDBINIWithSQlServer(TxtServer.Text, TxtDatabase.Text, TxtUserID.Text, TxtPassword.Text) Then
+            _DBConnString = Config.DBConnString
+            _DBConnStringPivot = Config.DBConnStringPivot
+            DialogResult = Windows.Forms.DialogResult.OK
+            Me.Close()
+        End If
+    End Sub
+
     Private Sub frmDBConfig_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         HelpProvider1.SetHelpKeyword(Me, Me.Text)
     End Sub

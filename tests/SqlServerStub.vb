@@ -24,13 +24,14 @@ Public Class SqlServerStub
         End Get
     End Property
 
-    ' Runs work while a timer closes every message box it opens; gives the closed boxes' captions.
+    ' Runs work while a timer closes every form (message box) it opens; gives their captions.
     Public Shared Function ClosingMessageBoxes(work As Action) As List(Of String)
         Dim closed As New List(Of String)
+        Dim before = Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).ToList()
         Using timer As New Windows.Forms.Timer()
             timer.Interval = 300
             AddHandler timer.Tick, Sub()
-                                       For Each box As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).ToList()
+                                       For Each box As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).Except(before).ToList()
                                            closed.Add(box.Text)
                                            box.Close()
                                        Next
