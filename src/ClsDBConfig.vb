@@ -104,7 +104,7 @@ Public Class ClsDBConfig
             Dim INI As New ClsINI(_INIFileName)
             Dim crypt As New ClsCrypt(_sKey)
 
-            INI.Write(ScetionName, KeyName, crypt.EncryptString(KeyValue))
+            If Not INI.Write(ScetionName, KeyName, crypt.EncryptString(KeyValue)) Then Throw New ComponentModel.Win32Exception()
             Return True
         Catch ex As Exception
 
@@ -118,16 +118,15 @@ Public Class ClsDBConfig
         Dim value As Boolean = False
 
         If Password = "" Then
-            _DBConnString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & AccessName
-            _DBConnStringPivot = "ODBC;DSN=MS Access Database;DBQ=" & AccessName
+            _DBConnString = (New DbConnectionStringBuilder() From {{"Provider", "Microsoft.Jet.OLEDB.4.0"}, {"Data Source", Trim(AccessName)}}).ConnectionString
+            _DBConnStringPivot = "ODBC;" & (New DbConnectionStringBuilder(True) From {{"DSN", "MS Access Database"}, {"DBQ", AccessName}}).ConnectionString
         Else
-            _DBConnString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & AccessName & ";Persist Security Info=True;Jet OLEDB:Database Password=" & Password
-            _DBConnStringPivot = "ODBC;DSN=MS Access Database;DBQ=" & AccessName & ";UID=admin;PWD=" & Password
+            _DBConnString = (New DbConnectionStringBuilder() From {{"Provider", "Microsoft.Jet.OLEDB.4.0"}, {"Data Source", Trim(AccessName)}, {"Persist Security Info", "True"}, {"Jet OLEDB:Database Password", Trim(Password)}}).ConnectionString
+            _DBConnStringPivot = "ODBC;" & (New DbConnectionStringBuilder(True) From {{"DSN", "MS Access Database"}, {"DBQ", AccessName}, {"UID", "admin"}, {"PWD", Password}}).ConnectionString
         End If
 
         If TestConnect() Then
-            WriteDBINI()
-            value = True
+            value = WriteDBINI()
         End If
 
         Return value
@@ -137,13 +136,12 @@ Public Class ClsDBConfig
                                   ByVal UserID As String, ByVal Password As String) As Boolean
         Dim value As Boolean = False
 
-        _DBConnString = "Data Source=" & ServerName & ";Initial Catalog=" & DBName & ";Persist Security Info=True;User ID=" & UserID & ";Password=" & Password
-        _DBConnStringPivot = "ODBC;DRIVER=SQL Server; SERVER=" & ServerName & ";UID=" & UserID & ";PWD=" & Password & ";DATABASE=" & DBName
+        _DBConnString = (New DbConnectionStringBuilder() From {{"Data Source", Trim(ServerName)}, {"Initial Catalog", Trim(DBName)}, {"Persist Security Info", "True"}, {"User ID", Trim(UserID)}, {"Password", Trim(Password)}}).ConnectionString
+        _DBConnStringPivot = "ODBC;DRIVER=SQL Server; " & (New DbConnectionStringBuilder(True) From {{"SERVER", ServerName}, {"UID", UserID}, {"PWD", Password}, {"DATABASE", DBName}}).ConnectionString
 
 
         If TestConnect() Then
-            WriteDBINI()
-            value = True
+            value = WriteDBINI()
         End If
 
         Return value
@@ -195,14 +193,14 @@ Public Class ClsDBConfig
     Private Sub WriteConnectionString()
         Dim crypt As New ClsCrypt(_sKey)
         Dim INI As New ClsINI(_INIFileName)
-        INI.Write(_ProviderName, "ConnectionString", crypt.EncryptString(_DBConnString))
+        If Not INI.Write(_ProviderName, "ConnectionString", crypt.EncryptString(_DBConnString)) Then Throw New ComponentModel.Win32Exception()
         crypt = Nothing
         INI = Nothing
     End Sub
     Private Sub WriteConnectionStringPivot()
         Dim crypt As New ClsCrypt(_sKey)
         Dim INI As New ClsINI(_INIFileName)
-        INI.Write(_ProviderName, "ConnectionStringPivot", crypt.EncryptString(_DBConnStringPivot))
+        If Not INI.Write(_ProviderName, "ConnectionStringPivot", crypt.EncryptString(_DBConnStringPivot)) Then Throw New ComponentModel.Win32Exception()
         crypt = Nothing
         INI = Nothing
     End Sub

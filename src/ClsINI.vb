@@ -40,10 +40,10 @@ Public Class ClsINI
         Try
             ' Writes information to the INI file
 
-            WritePrivateProfileString(SectionName, _
+            If WritePrivateProfileString(SectionName, _
                                       KeyName, _
                                       Value, _
-                                      _INIFileName)
+                                      _INIFileName) = 0 Then Return False
             Return True
 
         Catch ex As Exception
@@ -86,8 +86,8 @@ Public Class ClsINI
     Public Function Delete(ByVal SectionName As String) As Boolean
         Try
             ' Deletes an entire section from the INI file
-            WritePrivateProfileString(SectionName, Nothing, _
-                                      Nothing, _INIFileName)
+            If WritePrivateProfileString(SectionName, Nothing, _
+                                      Nothing, _INIFileName) = 0 Then Return False
             Return True
         Catch
             Return False
@@ -98,8 +98,8 @@ Public Class ClsINI
                            ByVal KeyName As String) As Boolean
         Try
             ' Delete a particular key in a particular section
-            WritePrivateProfileString(SectionName, KeyName, _
-                                      Nothing, _INIFileName)
+            If WritePrivateProfileString(SectionName, KeyName, _
+                                      Nothing, _INIFileName) = 0 Then Return False
             Return True
         Catch
             Return False

@@ -7,6 +7,7 @@
 #include <string.h>
 #include <strings.h>
 #include <ctype.h>
+#include <errno.h>
 
 typedef struct { char **line; int count; } Lines;
 
@@ -106,6 +107,7 @@ int WritePrivateProfileStringA(const char *section, const char *key,
 
     f = fopen(path, "w");
     ok = f != NULL;
+    if (!ok) errno = errno == ENOENT ? 3 : 5;   /* Windows' last error: path not found, access denied */
     for (i = 0; ok && i <= l.count; i++) {
         if (added && i == (cut >= 0 ? cut : start >= 0 ? end : l.count))
             fprintf(f, "%s\r\n", added);                 /* replaces or adds */

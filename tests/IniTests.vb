@@ -15,5 +15,6 @@ Public Class IniTests
         Assert.Equal("", ini.Read("Main", "Name"))
         Assert.Equal("", ini.Read("Main", "Never"))
         IO.File.Delete(ini.INIFileName)
+        Assert.False(New ClsINI(IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString(), "x.ini")).Write("Main", "Server", "db2"))
     End Sub
 End Class
