@@ -175,7 +175,6 @@ Public Class ClsDBConfig
 
     Private Function WriteDBINI() As Boolean
         Try
-            Dim crypt As New ClsCrypt(_sKey)
 
             WriteConnectionString()
             WriteConnectionStringPivot()
